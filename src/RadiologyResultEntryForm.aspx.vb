@@ -394,7 +394,7 @@ Public Class radiology_radiologyresultentryform_aspx
         Dim ctrl As New HtmlGenericControl("div")
         lblClinicalInfo = ctrl
         ctrl.ID = "lblClinicalInfo"
-        CType(ctrl, IAttributeAccessor).SetAttribute("style", "width: 90%;font-weight: 100; font-weight: 100; max-width: 90%; overflow: hidden; text-overflow: ellipsis;")
+        CType(ctrl, IAttributeAccessor).SetAttribute("style", "width: 90%;font-weight: 100; max-width: 90%; overflow: hidden; text-overflow: ellipsis;")
         Dim parser As IParserAccessor = ctrl
         parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                    "))
         Return ctrl
@@ -405,7 +405,7 @@ Public Class radiology_radiologyresultentryform_aspx
         Dim ctrl As New HtmlGenericControl("div")
         lblTechInstn = ctrl
         ctrl.ID = "lblTechInstn"
-        CType(ctrl, IAttributeAccessor).SetAttribute("style", "width: 90%;font-weight: 100; font-weight: 100; max-width: 90%; overflow: hidden; text-overflow: ellipsis;")
+        CType(ctrl, IAttributeAccessor).SetAttribute("style", "width: 90%;font-weight: 100; max-width: 90%; overflow: hidden; text-overflow: ellipsis;")
         Dim parser As IParserAccessor = ctrl
         parser.AddParsedSubObject(New LiteralControl(vbCrLf & vbCrLf & "                                    "))
         Return ctrl

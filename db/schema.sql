@@ -1,0 +1,45 @@
+-- The tables of the Radiology Result Entry form. The hospital system fills the order lines,
+-- patients, bills and lists; the form writes the results. Applied by ./start on every start.
+CREATE TABLE IF NOT EXISTS patient (
+    pt_no         varchar(20) PRIMARY KEY,
+    pt_salutation varchar(10) NOT NULL DEFAULT '',
+    pt_name       varchar(100) NOT NULL,
+    pt_sex        char(1) NOT NULL,
+    pt_dob        date NOT NULL
+);
+
+-- do_type: R radiologist, A anaesthesiologist, D any other doctor.
+CREATE TABLE IF NOT EXISTS doctor (
+    do_code varchar(20) PRIMARY KEY,
+    do_name varchar(100) NOT NULL,
+    do_type char(1) NOT NULL DEFAULT 'D'
+);
+
+-- pd_type: R radiology procedure, C contrast agent.
+CREATE TABLE IF NOT EXISTS procedure (
+    pd_code  varchar(20) PRIMARY KEY,
+    pdc_desc varchar(200) NOT NULL,
+    pd_type  char(1) NOT NULL DEFAULT 'R'
+);
+
+CREATE TABLE IF NOT EXISTS bill (
+    bm_slno      bigint PRIMARY KEY,
+    bm_billno    varchar(20) NOT NULL,
+    bm_billdate  date NOT NULL,
+    pt_no        varchar(20) NOT NULL,
+    bm_ipno      varchar(20) NOT NULL DEFAULT '',
+    bm_bedno     varchar(20) NOT NULL DEFAULT '',
+    bm_refdocode varchar(20) NOT NULL DEFAULT '',
+    bm_mlc       char(1) NOT NULL DEFAULT 'N'
+);
+
+-- One order line of a bill: BmcSlno is the bill, bmcCnt the line.
+CREATE TABLE IF NOT EXISTS bill_line (
+    bmc_slno         bigint NOT NULL,
+    bmc_cnt          int NOT NULL,
+    pd_code          varchar(20) NOT NULL,
+    bmc_orderno      varchar(20) NOT NULL DEFAULT '',
+    bmc_clinicalinfo text NOT NULL DEFAULT '',
+    bmc_techinstn    text NOT NULL DEFAULT '',
+    PRIMARY KEY (bmc_slno, bmc_cnt)
+);

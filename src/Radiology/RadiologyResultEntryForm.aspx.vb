@@ -1,0 +1,201 @@
+' Code-behind of ~/Radiology/RadiologyResultEntryForm.aspx: the controls the page class builds, the
+' attachment types its script checks, and the server handlers. The order line comes from the query
+' string (BmcSlno, bmcCnt, PdCode); the data lives in PostgreSQL (db/schema.sql).
+Partial Public Class Radiology_ResultEntryForm
+    Inherits Page
+    Implements SessionState.IRequiresSessionState
+
+    Protected WithEvents ScriptManager1 As ScriptManager
+    Protected WithEvents DivPtNo As HtmlGenericControl
+    Protected WithEvents DivPtName As HtmlGenericControl
+    Protected WithEvents SpnMlcIndication As HtmlGenericControl
+    Protected WithEvents DivGenderAge As HtmlGenericControl
+    Protected WithEvents DivDoctor As HtmlGenericControl
+    Protected WithEvents DivIPNo As HtmlGenericControl
+    Protected WithEvents divRoomNo As HtmlGenericControl
+    Protected WithEvents DivOrder As HtmlGenericControl
+    Protected WithEvents DivBillNo As HtmlGenericControl
+    Protected WithEvents DivBillDate As HtmlGenericControl
+    Protected WithEvents DivReportDate As HtmlGenericControl
+    Protected WithEvents HidBmcCnt As HtmlInputHidden
+    Protected WithEvents HidBmcSlno As HtmlInputHidden
+    Protected WithEvents hidOrderNo As HtmlInputHidden
+    Protected WithEvents HidPD_CODE As HtmlInputHidden
+    Protected WithEvents hidSex As HtmlInputHidden
+    Protected WithEvents hidDayAge As HtmlInputHidden
+    Protected WithEvents hidMothAge As HtmlInputHidden
+    Protected WithEvents hidYearAge As HtmlInputHidden
+    Protected WithEvents RefDoctor As HtmlInputHidden
+    Protected WithEvents hidSalutation As HtmlInputHidden
+    Protected WithEvents hidScanNo As HtmlInputHidden
+    Protected WithEvents HidBillDate As HtmlInputHidden
+    Protected WithEvents hidIpno As HtmlInputHidden
+    Protected WithEvents hidPreUserCode As HtmlInputHidden
+    Protected WithEvents hidPtcName As HtmlInputHidden
+    Protected WithEvents hidpgCode As HtmlInputHidden
+    Protected WithEvents hdnPageAutoSave As HtmlInputHidden
+    Protected WithEvents hdnAssignedDocode As HtmlInputHidden
+    Protected WithEvents hdnLinkBmcSlno As HtmlInputHidden
+    Protected WithEvents hdnLinkBmcCnt As HtmlInputHidden
+    Protected WithEvents lblClinicalInfo As HtmlGenericControl
+    Protected WithEvents lblTechInstn As HtmlGenericControl
+    Protected WithEvents divExamDetail As HtmlGenericControl
+    Protected WithEvents lblProcedure As HtmlGenericControl
+    Protected WithEvents cmbLinkProcedure As DropDownList
+    Protected WithEvents divLinkProc As HtmlGenericControl
+    Protected WithEvents cmbDataType As HtmlSelect
+    Protected WithEvents txtReportNameEdit As HtmlInputText
+    Protected WithEvents hdnReportId As HtmlInputHidden
+    Protected WithEvents tabResult As HtmlGenericControl
+    Protected WithEvents tabContrast As HtmlGenericControl
+    Protected WithEvents hidFormCode As HtmlInputHidden
+    Protected WithEvents txtRadiolgist As HtmlInputText
+    Protected WithEvents hidRadiologist As HtmlInputHidden
+    Protected WithEvents txtMachineName As HtmlInputText
+    Protected WithEvents hidMachineCode As HtmlInputHidden
+    Protected WithEvents ckFormContent As CKEditor.NET.CKEditorControl
+    Protected WithEvents txtImpression As CKEditor.NET.CKEditorControl
+    Protected WithEvents rptContrastDetails As Repeater
+    Protected WithEvents updContrastDetails As UpdatePanel
+    Protected WithEvents rptFilimDetails As Repeater
+    Protected WithEvents updFilimDetails As UpdatePanel
+    Protected WithEvents chkAnaesReq As HtmlInputCheckBox
+    Protected WithEvents txtAneasTypes As HtmlInputText
+    Protected WithEvents hidAnTypeCode As HtmlInputHidden
+    Protected WithEvents txtAnesthesiologist As HtmlInputText
+    Protected WithEvents hdnAnesthesiologist As HtmlInputHidden
+    Protected WithEvents txtAnaesRemarks As HtmlTextArea
+    Protected WithEvents RptMedication As Repeater
+    Protected WithEvents chkProvResult As HtmlInputCheckBox
+    Protected WithEvents DivProResult As HtmlGenericControl
+    Protected WithEvents chkOnCall As HtmlInputCheckBox
+    Protected WithEvents txtCount As HtmlInputText
+    Protected WithEvents txtRemarks As HtmlTextArea
+    Protected WithEvents hidFileName As HtmlInputHidden
+    Protected WithEvents hidVirtualPath As HtmlInputHidden
+    Protected WithEvents rptAttachmants As Repeater
+    Protected WithEvents FupFname As FileUpload
+    Protected WithEvents hidfile As HtmlInputHidden
+    Protected WithEvents spfile As HtmlGenericControl
+    Protected WithEvents btnUpload As Button
+    Protected WithEvents UpdatePanel2 As UpdatePanel
+    Protected WithEvents chkVerified As HtmlInputCheckBox
+    Protected WithEvents DivVerification As HtmlGenericControl
+    Protected WithEvents chkPreliminary As HtmlInputCheckBox
+    Protected WithEvents DivPreliminary As HtmlGenericControl
+    Protected WithEvents btnAssign As HtmlInputButton
+    Protected WithEvents hdnMode As HtmlInputHidden
+    Protected WithEvents btnSave As HtmlInputButton
+    Protected WithEvents btnLoad As HtmlInputButton
+    Protected WithEvents btnPrint As HtmlInputButton
+    Protected WithEvents btnAttach As HtmlInputButton
+    Protected WithEvents btnClear As HtmlInputButton
+    Protected WithEvents Upd1 As UpdatePanel
+    Protected WithEvents divRadiologist As HtmlGenericControl
+    Protected WithEvents form1 As HtmlForm
+
+    ' The attachment types, as the page script reads them: extensions separated by commas.
+    Protected sAllowedTypes As String = "jpg,jpeg,png,gif,bmp"
+
+    Private Shared Function OpenConnection() As NpgsqlConnection
+        Dim conn As New NpgsqlConnection(Configuration.ConfigurationManager.ConnectionStrings("Radiology").ConnectionString)
+        conn.Open()
+        Return conn
+    End Function
+
+    ' Runs a query whose values are passed as @p0, @p1, ... in the order given.
+    Private Shared Function Query(sql As String, ParamArray values() As Object) As DataTable
+        Using conn As NpgsqlConnection = OpenConnection(), cmd As New NpgsqlCommand(sql, conn)
+            For i As Integer = 0 To values.Length - 1
+                cmd.Parameters.AddWithValue("p" & i, values(i))
+            Next
+            Dim table As New DataTable()
+            Using reader As NpgsqlDataReader = cmd.ExecuteReader()
+                table.Load(reader)
+            End Using
+            Return table
+        End Using
+    End Function
+
+    Protected Sub Page_Load(sender As Object, e As EventArgs) Handles Me.Load
+        If Not IsPostBack Then
+            LoadOrder()
+            BindLists()
+        End If
+    End Sub
+
+    ' Fills the header, the exam box and the hidden keys from the order line.
+    Private Sub LoadOrder()
+        Dim order As DataTable = Query(
+            "SELECT p.pt_no, p.pt_salutation, p.pt_name, p.pt_sex, b.bm_billno, b.bm_billdate, b.bm_ipno," &
+            " b.bm_bedno, b.bm_refdocode, b.bm_mlc, COALESCE(d.do_name, '') AS do_name, l.bmc_orderno," &
+            " l.bmc_clinicalinfo, l.bmc_techinstn, l.pd_code, pr.pdc_desc," &
+            " date_part('year', age(b.bm_billdate, p.pt_dob))::int AS age_y," &
+            " date_part('month', age(b.bm_billdate, p.pt_dob))::int AS age_m," &
+            " date_part('day', age(b.bm_billdate, p.pt_dob))::int AS age_d" &
+            " FROM bill_line l JOIN bill b ON b.bm_slno = l.bmc_slno JOIN patient p ON p.pt_no = b.pt_no" &
+            " JOIN procedure pr ON pr.pd_code = l.pd_code LEFT JOIN doctor d ON d.do_code = b.bm_refdocode" &
+            " WHERE l.bmc_slno = @p0 AND l.bmc_cnt = @p1",
+            CLng(Request.QueryString("BmcSlno")), CInt(Request.QueryString("bmcCnt")))
+        If order.Rows.Count = 0 Then Return
+        Dim row As DataRow = order.Rows(0)
+        Dim billDate As String = CDate(row("bm_billdate")).ToString("dd/MM/yyyy")
+        DivPtNo.InnerText = row("pt_no")
+        DivPtName.InnerText = Trim(row("pt_salutation") & " " & row("pt_name"))
+        SpnMlcIndication.Visible = row("bm_mlc") = "Y"
+        DivGenderAge.InnerText = String.Format("{0} / {1}Y {2}M {3}D", row("pt_sex"), row("age_y"), row("age_m"), row("age_d"))
+        DivDoctor.InnerText = row("do_name")
+        DivIPNo.InnerText = row("bm_ipno")
+        divRoomNo.InnerText = row("bm_bedno")
+        DivOrder.InnerText = row("bmc_orderno")
+        DivBillNo.InnerText = row("bm_billno")
+        DivBillDate.InnerText = billDate
+        DivReportDate.InnerText = Date.Today.ToString("dd/MM/yyyy")
+        lblClinicalInfo.InnerText = row("bmc_clinicalinfo")
+        lblTechInstn.InnerText = row("bmc_techinstn")
+        lblProcedure.InnerText = row("pdc_desc")
+        HidBmcSlno.Value = Request.QueryString("BmcSlno")
+        HidBmcCnt.Value = Request.QueryString("bmcCnt")
+        HidPD_CODE.Value = row("pd_code")
+        hidOrderNo.Value = row("bmc_orderno")
+        hidSex.Value = row("pt_sex")
+        hidYearAge.Value = row("age_y")
+        hidMothAge.Value = row("age_m")
+        hidDayAge.Value = row("age_d")
+        RefDoctor.Value = row("bm_refdocode")
+        hidSalutation.Value = row("pt_salutation")
+        hidScanNo.Value = Request.QueryString("ScanNo")
+        HidBillDate.Value = billDate
+        hidIpno.Value = row("bm_ipno")
+    End Sub
+
+    ' The lists bound to the repeaters, kept in view state across postbacks. Each row carries
+    ' Saved (stored already) and Removed (deleted on screen, to be deleted by the next save).
+    Private Shared Function NewList(name As String, ParamArray columns() As String) As DataTable
+        Dim table As New DataTable(name)
+        For Each column As String In columns
+            table.Columns.Add(column, GetType(String)).DefaultValue = ""
+        Next
+        Return table
+    End Function
+
+    Private Sub BindLists()
+        ViewState("Contrast") = NewList("Contrast", "pdc_desc", "rcc_contrastpdcode", "RCC_REACTION", "Saved", "Removed")
+        ViewState("Filim") = NewList("Filim", "FLC_DESC", "FL_CODE", "FLN_USED", "FLN_WASTED", "Saved", "Removed")
+        ViewState("Medication") = NewList("Medication", "ItemName", "ItemCode", "ItemRemarks", "ITChecked", "RMN_SLNO", "Saved", "Removed")
+        ViewState("Attachments") = NewList("Attachments", "File", "VirtualPath", "Saved")
+        BindList(rptContrastDetails, "Contrast")
+        BindList(rptFilimDetails, "Filim")
+        BindList(RptMedication, "Medication")
+        BindList(rptAttachmants, "Attachments")
+    End Sub
+
+    ' Binds the rows not removed; a command's row number counts these rows only.
+    Private Sub BindList(repeater As Repeater, key As String)
+        Dim table As DataTable = ViewState(key)
+        Dim view As New DataView(table)
+        If table.Columns.Contains("Removed") Then view.RowFilter = "Removed <> 'Y'"
+        repeater.DataSource = view
+        repeater.DataBind()
+    End Sub
+End Class
