@@ -43,3 +43,32 @@ CREATE TABLE IF NOT EXISTS bill_line (
     bmc_techinstn    text NOT NULL DEFAULT '',
     PRIMARY KEY (bmc_slno, bmc_cnt)
 );
+
+-- The lists behind the lookup boxes. Radiologists and anaesthesiologists are doctors (do_type),
+-- contrast agents are procedures (pd_type).
+CREATE TABLE IF NOT EXISTS report_template (
+    rt_id   serial PRIMARY KEY,
+    pd_code varchar(20) NOT NULL,
+    rt_name varchar(200) NOT NULL,
+    rt_text text NOT NULL DEFAULT ''
+);
+
+CREATE TABLE IF NOT EXISTS machine (
+    mc_code varchar(20) PRIMARY KEY,
+    mc_name varchar(100) NOT NULL
+);
+
+CREATE TABLE IF NOT EXISTS film (
+    fl_code  varchar(20) PRIMARY KEY,
+    flc_desc varchar(100) NOT NULL
+);
+
+CREATE TABLE IF NOT EXISTS medicine (
+    item_code varchar(20) PRIMARY KEY,
+    item_name varchar(200) NOT NULL
+);
+
+CREATE TABLE IF NOT EXISTS anaesthesia_type (
+    an_code varchar(20) PRIMARY KEY,
+    an_desc varchar(100) NOT NULL
+);

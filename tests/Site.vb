@@ -63,6 +63,22 @@ Public Module Site
         wait.Until(Function(d) CBool(Script(d, condition)))
     End Sub
 
+    ' A box by the last part of its posted name, so that entry rows' boxes are found too.
+    Public Function Box(driver As IWebDriver, name As String) As IWebElement
+        Return driver.FindElement(By.CssSelector("[name$='" & name & "']"))
+    End Function
+
+    ' Types into a lookup box, picks the entry called entry from the list that comes up, and
+    ' returns how many entries the list held.
+    Public Function Choose(driver As IWebDriver, name As String, typed As String, entry As String) As Integer
+        Box(driver, name).SendKeys(typed)
+        Dim wait As New WebDriverWait(driver, TimeSpan.FromSeconds(10))
+        Dim found As IWebElement = wait.Until(Function(d) d.FindElements(By.XPath("//div[@id='lookupList']/div[.='" & entry & "']")).FirstOrDefault())
+        Dim count As Integer = driver.FindElements(By.CssSelector("#lookupList div")).Count
+        found.Click()
+        Return count
+    End Function
+
     Public Function Text(driver As IWebDriver, id As String) As String
         Return driver.FindElement(By.Id(id)).Text
     End Function

@@ -169,6 +169,35 @@ Partial Public Class Radiology_ResultEntryForm
         hidIpno.Value = row("bm_ipno")
     End Sub
 
+    ' The lists behind the lookup boxes, by the Type the page script sends: the code and name of each
+    ' entry whose name holds the typed text (@p0); templates are those of the procedure (@p1).
+    Private Shared ReadOnly LookupSql As New Dictionary(Of String, String) From {
+        {"FormName", "SELECT rt_id::text, rt_name FROM report_template WHERE pd_code = @p1 AND rt_name ILIKE @p0 ORDER BY rt_name"},
+        {"Radiologist", "SELECT do_code, do_name FROM doctor WHERE do_type = 'R' AND do_name ILIKE @p0 ORDER BY do_name"},
+        {"Anaesthesiologist", "SELECT do_code, do_name FROM doctor WHERE do_type = 'A' AND do_name ILIKE @p0 ORDER BY do_name"},
+        {"Machine", "SELECT mc_code, mc_name FROM machine WHERE mc_name ILIKE @p0 ORDER BY mc_name"},
+        {"Contrast", "SELECT pd_code, pdc_desc FROM procedure WHERE pd_type = 'C' AND pdc_desc ILIKE @p0 ORDER BY pdc_desc"},
+        {"Film", "SELECT fl_code, flc_desc FROM film WHERE flc_desc ILIKE @p0 ORDER BY flc_desc"},
+        {"Medicine", "SELECT item_code, item_name FROM medicine WHERE item_name ILIKE @p0 ORDER BY item_name"},
+        {"AnaesthesiaType", "SELECT an_code, an_desc FROM anaesthesia_type WHERE an_desc ILIKE @p0 ORDER BY an_desc"}}
+
+    <Services.WebMethod()>
+    Public Shared Function GetLookup(paramData As Dictionary(Of String, Object)) As List(Of String())
+        Dim procedure As Object = Nothing
+        paramData.TryGetValue("procedure", procedure)
+        Dim items As New List(Of String())
+        For Each row As DataRow In Query(LookupSql(paramData("Type")), "%" & paramData("Text") & "%", procedure & "").Rows
+            items.Add({row(0), row(1)})
+        Next
+        Return items
+    End Function
+
+    ' J2: the chosen template's text goes into the report editor.
+    Protected Sub btnLoad_ServerClick(sender As Object, e As EventArgs) Handles btnLoad.ServerClick
+        Dim template As DataTable = Query("SELECT rt_text FROM report_template WHERE rt_id = @p0", CInt(hdnReportId.Value))
+        If template.Rows.Count > 0 Then ckFormContent.Text = template.Rows(0)("rt_text")
+    End Sub
+
     ' The lists bound to the repeaters, kept in view state across postbacks. Each row carries
     ' Saved (stored already) and Removed (deleted on screen, to be deleted by the next save).
     Private Shared Function NewList(name As String, ParamArray columns() As String) As DataTable
