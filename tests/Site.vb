@@ -79,6 +79,37 @@ Public Module Site
         Return count
     End Function
 
+    ' Runs click, an asynchronous postback of Upd1, and waits until the panel is drawn again.
+    Public Sub AfterPostback(driver As IWebDriver, click As Action)
+        Script(driver, "document.getElementById('HidBmcSlno').setAttribute('data-stale', '1')")
+        click()
+        WaitUntil(driver, "var h = document.getElementById('HidBmcSlno'); return h && !h.hasAttribute('data-stale')" &
+                          " && !Sys.WebForms.PageRequestManager.getInstance().get_isInAsyncPostBack()")
+    End Sub
+
+    ' The item rows of a list table as they show: the cells' text joined by "|".
+    Public Function Rows(driver As IWebDriver, table As String) As String()
+        Return driver.FindElements(By.XPath("//table[@id='" & table & "']//tr[.//input[contains(@name, 'hidItemSlno')]]")) _
+            .Select(Function(r) String.Join("|", r.FindElements(By.TagName("td")).Select(Function(c) c.Text.Trim()))).ToArray()
+    End Function
+
+    ' Clicks the button with the given tooltip in the n-th item row (from 1) or, with 0, the entry row.
+    Public Sub RowButton(driver As IWebDriver, table As String, title As String, Optional n As Integer = 0)
+        Dim path As String = If(n = 0, "//table[@id='" & table & "']//tr[.//input[@type='text']]",
+                                 "(//table[@id='" & table & "']//tr[.//input[contains(@name, 'hidItemSlno')]])[" & n & "]")
+        AfterPostback(driver, Sub() driver.FindElement(By.XPath(path & "//input[@title='" & title & "']")).Click())
+    End Sub
+
+    ' Waits for the page's alert, accepts it and returns its text.
+    Public Function AcceptAlert(driver As IWebDriver) As String
+        Dim wait As New WebDriverWait(driver, TimeSpan.FromSeconds(10))
+        wait.IgnoreExceptionTypes(GetType(NoAlertPresentException))
+        Dim alert As IAlert = wait.Until(Function(d) d.SwitchTo().Alert())
+        Dim message As String = alert.Text
+        alert.Accept()
+        Return message
+    End Function
+
     Public Function Text(driver As IWebDriver, id As String) As String
         Return driver.FindElement(By.Id(id)).Text
     End Function

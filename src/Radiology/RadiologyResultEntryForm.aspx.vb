@@ -219,12 +219,107 @@ Partial Public Class Radiology_ResultEntryForm
         BindList(rptAttachmants, "Attachments")
     End Sub
 
-    ' Binds the rows not removed; a command's row number counts these rows only.
-    Private Sub BindList(repeater As Repeater, key As String)
-        Dim table As DataTable = ViewState(key)
+    ' The rows shown: those not removed. A command's row number counts these rows only.
+    Private Shared Function ShownRows(table As DataTable) As DataView
         Dim view As New DataView(table)
         If table.Columns.Contains("Removed") Then view.RowFilter = "Removed <> 'Y'"
-        repeater.DataSource = view
+        Return view
+    End Function
+
+    Private Sub BindList(repeater As Repeater, key As String)
+        repeater.DataSource = ShownRows(ViewState(key))
         repeater.DataBind()
+    End Sub
+
+    ' J4 to J6: each list's entry row fields (the item's name, its code, then the rest) and the
+    ' columns they fill.
+    Protected Sub rptContrastDetails_ItemCommand(source As Object, e As RepeaterCommandEventArgs) Handles rptContrastDetails.ItemCommand
+        ListCommand(rptContrastDetails, "Contrast", e, {"txtContrastAgent", "hidContrastAgent", "CmbReaction"},
+                    {"pdc_desc", "rcc_contrastpdcode", "RCC_REACTION"}, "Choose the contrast agent from the list.")
+    End Sub
+
+    ' Mono's HtmlSelect empties its items when it is data-bound, even with no data source, so the
+    ' entry row's No/Yes reactions are taken before the row is bound and put back after.
+    Private reactions As ListItem()
+
+    Protected Sub rptContrastDetails_ItemCreated(sender As Object, e As RepeaterItemEventArgs) Handles rptContrastDetails.ItemCreated
+        If e.Item.ItemType = ListItemType.Footer Then reactions = CType(e.Item.FindControl("CmbReaction"), HtmlSelect).Items.Cast(Of ListItem)().ToArray()
+    End Sub
+
+    Protected Sub rptContrastDetails_ItemDataBound(sender As Object, e As RepeaterItemEventArgs) Handles rptContrastDetails.ItemDataBound
+        If e.Item.ItemType = ListItemType.Footer Then CType(e.Item.FindControl("CmbReaction"), HtmlSelect).Items.AddRange(reactions)
+    End Sub
+
+    Protected Sub rptFilimDetails_ItemCommand(source As Object, e As RepeaterCommandEventArgs) Handles rptFilimDetails.ItemCommand
+        ListCommand(rptFilimDetails, "Filim", e, {"txtFilim", "hidFilimCode", "txtnoFilmUsed", "txtnoFilmWasted"},
+                    {"FLC_DESC", "FL_CODE", "FLN_USED", "FLN_WASTED"}, "Choose the film from the list.")
+    End Sub
+
+    Protected Sub RptMedication_ItemCommand(source As Object, e As RepeaterCommandEventArgs) Handles RptMedication.ItemCommand
+        ListCommand(RptMedication, "Medication", e, {"txtMedicineName", "hidMedicineCode", "txtMedremarks", "chkMedGiven"},
+                    {"ItemName", "ItemCode", "ItemRemarks", "ITChecked"}, "Choose the medicine from the list.")
+    End Sub
+
+    ' AddRow appends the entry row's item as a new row; EditItem puts a row back into the entry row
+    ' and takes it off the list, as DeleteItem does: a new row goes, a saved one stays with
+    ' Removed = "Y" for the next save to delete. ClearItem empties the entry row. The list is
+    ' bound again after each, which also empties the entry row.
+    Private Sub ListCommand(repeater As Repeater, key As String, e As RepeaterCommandEventArgs, fields As String(), columns As String(), missing As String)
+        Dim table As DataTable = ViewState(key)
+        Dim edited As Object() = Nothing
+        Select Case e.CommandName
+            Case "AddRow"
+                If FieldValue(e.Item.FindControl(fields(1))) = "" Then
+                    Alert(missing)
+                    Return
+                End If
+                Dim row As DataRow = table.NewRow()
+                For i As Integer = 0 To fields.Length - 1
+                    row(columns(i)) = FieldValue(e.Item.FindControl(fields(i)))
+                Next
+                row("Saved") = "N"
+                row("Removed") = "N"
+                table.Rows.Add(row)
+            Case "EditItem", "DeleteItem"
+                Dim row As DataRow = ShownRows(table)(CInt(e.CommandArgument) - 1).Row
+                If e.CommandName = "EditItem" Then edited = columns.Select(Function(c) row(c)).ToArray()
+                If row("Saved") = "Y" Then
+                    row("Removed") = "Y"
+                Else
+                    table.Rows.Remove(row)
+                End If
+        End Select
+        BindList(repeater, key)
+        If edited IsNot Nothing Then
+            Dim footer As Control = repeater.Controls(repeater.Controls.Count - 1)
+            For i As Integer = 0 To fields.Length - 1
+                SetFieldValue(footer.FindControl(fields(i)), edited(i))
+            Next
+        End If
+    End Sub
+
+    Private Shared Function FieldValue(field As Control) As String
+        If TypeOf field Is HtmlInputCheckBox Then Return If(CType(field, HtmlInputCheckBox).Checked, "Y", "N")
+        Return CObj(field).Value
+    End Function
+
+    Private Shared Sub SetFieldValue(field As Control, value As String)
+        If TypeOf field Is HtmlInputCheckBox Then
+            CType(field, HtmlInputCheckBox).Checked = value = "Y"
+        Else
+            CObj(field).Value = value
+        End If
+    End Sub
+
+    Private Sub Alert(message As String)
+        ScriptManager.RegisterStartupScript(Upd1, GetType(Page), "alert", "alert(" & HttpUtility.JavaScriptStringEncode(message, True) & ");", True)
+    End Sub
+
+    ' J7: the anaesthesia fields are open while anaesthesia is required; the page class builds them
+    ' disabled on every request.
+    Protected Sub Page_PreRender(sender As Object, e As EventArgs) Handles Me.PreRender
+        txtAneasTypes.Disabled = Not chkAnaesReq.Checked
+        txtAnesthesiologist.Disabled = Not chkAnaesReq.Checked
+        txtAnaesRemarks.Disabled = Not chkAnaesReq.Checked
     End Sub
 End Class
