@@ -118,6 +118,8 @@ Partial Public Class Radiology_ResultEntryForm
     End Function
 
     Protected Sub Page_Load(sender As Object, e As EventArgs) Handles Me.Load
+        ' A file does not travel in an asynchronous postback.
+        ScriptManager1.RegisterPostBackControl(btnUpload)
         If Not IsPostBack Then
             LoadOrder()
             BindLists()
@@ -296,6 +298,27 @@ Partial Public Class Radiology_ResultEntryForm
                 SetFieldValue(footer.FindControl(fields(i)), edited(i))
             Next
         End If
+    End Sub
+
+    ' J8: the chosen file is stored in a folder of the order line under ~/Uploads and listed; a
+    ' type not in sAllowedTypes is refused.
+    Protected Sub btnUpload_Click(sender As Object, e As EventArgs) Handles btnUpload.Click
+        Dim name As String = IO.Path.GetFileName(FupFname.FileName)
+        If Not FupFname.HasFile OrElse Not sAllowedTypes.Split(","c).Contains(IO.Path.GetExtension(name).TrimStart("."c).ToLowerInvariant()) Then
+            spfile.InnerText = "Only " & sAllowedTypes & " files can be attached."
+            Return
+        End If
+        Dim folder As String = "~/Uploads/" & CLng(HidBmcSlno.Value) & "_" & CInt(HidBmcCnt.Value) & "/"
+        IO.Directory.CreateDirectory(Server.MapPath(folder))
+        FupFname.SaveAs(Server.MapPath(folder & name))
+        Dim table As DataTable = ViewState("Attachments")
+        Dim row As DataRow = table.NewRow()
+        row("File") = name
+        row("VirtualPath") = ResolveUrl(folder & name)
+        row("Saved") = "N"
+        table.Rows.Add(row)
+        spfile.InnerText = ""
+        BindList(rptAttachmants, "Attachments")
     End Sub
 
     Private Shared Function FieldValue(field As Control) As String
