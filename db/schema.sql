@@ -72,3 +72,57 @@ CREATE TABLE IF NOT EXISTS anaesthesia_type (
     an_code varchar(20) PRIMARY KEY,
     an_desc varchar(100) NOT NULL
 );
+
+-- What the form stores: one result per order line, with its contrast, film and medication rows
+-- and its attachments. Flags hold Y or N.
+CREATE TABLE IF NOT EXISTS radiology_result (
+    rr_id                serial PRIMARY KEY,
+    bmc_slno             bigint NOT NULL,
+    bmc_cnt              int NOT NULL,
+    rt_id                int NOT NULL,
+    rr_text              text NOT NULL,
+    rr_impression        text NOT NULL DEFAULT '',
+    rr_radiologist       varchar(20) NOT NULL,
+    rr_machine           varchar(20) NOT NULL,
+    rr_provisional       char(1) NOT NULL DEFAULT 'N',
+    rr_oncall            char(1) NOT NULL DEFAULT 'N',
+    rr_count             varchar(10) NOT NULL DEFAULT '',
+    rr_remarks           varchar(190) NOT NULL DEFAULT '',
+    rr_anaesthesia       char(1) NOT NULL DEFAULT 'N',
+    rr_antype            varchar(20) NOT NULL DEFAULT '',
+    rr_anaesthesiologist varchar(20) NOT NULL DEFAULT '',
+    rr_anaesremarks      varchar(500) NOT NULL DEFAULT '',
+    rr_assigned          varchar(20) NOT NULL DEFAULT '',
+    rr_verified          char(1) NOT NULL DEFAULT 'N',
+    rr_preliminary       char(1) NOT NULL DEFAULT 'N',
+    rr_usercode          varchar(20) NOT NULL DEFAULT '',
+    rr_date              timestamp NOT NULL,
+    UNIQUE (bmc_slno, bmc_cnt)
+);
+
+CREATE TABLE IF NOT EXISTS result_contrast (
+    rr_id              int NOT NULL,
+    rcc_contrastpdcode varchar(20) NOT NULL,
+    rcc_reaction       char(1) NOT NULL
+);
+
+CREATE TABLE IF NOT EXISTS result_film (
+    rr_id      int NOT NULL,
+    fl_code    varchar(20) NOT NULL,
+    fln_used   varchar(10) NOT NULL DEFAULT '',
+    fln_wasted varchar(10) NOT NULL DEFAULT ''
+);
+
+CREATE TABLE IF NOT EXISTS result_medication (
+    rmn_slno     serial PRIMARY KEY,
+    rr_id        int NOT NULL,
+    item_code    varchar(20) NOT NULL,
+    item_remarks varchar(500) NOT NULL DEFAULT '',
+    it_checked   char(1) NOT NULL DEFAULT 'N'
+);
+
+CREATE TABLE IF NOT EXISTS result_attachment (
+    rr_id   int NOT NULL,
+    ra_file varchar(260) NOT NULL,
+    ra_path varchar(400) NOT NULL
+);

@@ -31,6 +31,10 @@ Namespace CKEditor.NET
                 "CKEDITOR.replace('{0}', {{ extraPlugins: '{1}', height: '{2}', htmlEncodeOutput: true }});",
                 ClientID, ExtraPlugins, Height.ToString())
             ScriptManager.RegisterStartupScript(Me, GetType(CKEditorControl), ClientID, script, True)
+            ' An editor writes its text back into the textarea on a form submit only; an asynchronous
+            ' postback is not one, so the editors are told to before any postback reads the form.
+            ScriptManager.RegisterOnSubmitStatement(Me, GetType(CKEditorControl), "update",
+                "for (var n in CKEDITOR.instances) CKEDITOR.instances[n].updateElement();")
         End Sub
     End Class
 End Namespace

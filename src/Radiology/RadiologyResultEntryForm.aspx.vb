@@ -103,12 +103,17 @@ Partial Public Class Radiology_ResultEntryForm
         Return conn
     End Function
 
-    ' Runs a query whose values are passed as @p0, @p1, ... in the order given.
+    ' A command whose values are passed as @p0, @p1, ... in the order given.
+    Private Shared Function Command(conn As NpgsqlConnection, sql As String, values() As Object) As NpgsqlCommand
+        Dim cmd As New NpgsqlCommand(sql, conn)
+        For i As Integer = 0 To values.Length - 1
+            cmd.Parameters.AddWithValue("p" & i, values(i))
+        Next
+        Return cmd
+    End Function
+
     Private Shared Function Query(sql As String, ParamArray values() As Object) As DataTable
-        Using conn As NpgsqlConnection = OpenConnection(), cmd As New NpgsqlCommand(sql, conn)
-            For i As Integer = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("p" & i, values(i))
-            Next
+        Using conn As NpgsqlConnection = OpenConnection(), cmd As NpgsqlCommand = Command(conn, sql, values)
             Dim table As New DataTable()
             Using reader As NpgsqlDataReader = cmd.ExecuteReader()
                 table.Load(reader)
@@ -117,17 +122,25 @@ Partial Public Class Radiology_ResultEntryForm
         End Using
     End Function
 
+    Private Shared Function Execute(conn As NpgsqlConnection, sql As String, ParamArray values() As Object) As Object
+        Using cmd As NpgsqlCommand = Command(conn, sql, values)
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+
     Protected Sub Page_Load(sender As Object, e As EventArgs) Handles Me.Load
         ' A file does not travel in an asynchronous postback.
         ScriptManager1.RegisterPostBackControl(btnUpload)
         If Not IsPostBack Then
             LoadOrder()
-            BindLists()
+            LoadResult()
         End If
     End Sub
 
     ' Fills the header, the exam box and the hidden keys from the order line.
     Private Sub LoadOrder()
+        HidBmcSlno.Value = Request.QueryString("BmcSlno")
+        HidBmcCnt.Value = Request.QueryString("bmcCnt")
         Dim order As DataTable = Query(
             "SELECT p.pt_no, p.pt_salutation, p.pt_name, p.pt_sex, b.bm_billno, b.bm_billdate, b.bm_ipno," &
             " b.bm_bedno, b.bm_refdocode, b.bm_mlc, COALESCE(d.do_name, '') AS do_name, l.bmc_orderno," &
@@ -138,7 +151,7 @@ Partial Public Class Radiology_ResultEntryForm
             " FROM bill_line l JOIN bill b ON b.bm_slno = l.bmc_slno JOIN patient p ON p.pt_no = b.pt_no" &
             " JOIN procedure pr ON pr.pd_code = l.pd_code LEFT JOIN doctor d ON d.do_code = b.bm_refdocode" &
             " WHERE l.bmc_slno = @p0 AND l.bmc_cnt = @p1",
-            CLng(Request.QueryString("BmcSlno")), CInt(Request.QueryString("bmcCnt")))
+            CLng(HidBmcSlno.Value), CInt(HidBmcCnt.Value))
         If order.Rows.Count = 0 Then Return
         Dim row As DataRow = order.Rows(0)
         Dim billDate As String = CDate(row("bm_billdate")).ToString("dd/MM/yyyy")
@@ -156,8 +169,6 @@ Partial Public Class Radiology_ResultEntryForm
         lblClinicalInfo.InnerText = row("bmc_clinicalinfo")
         lblTechInstn.InnerText = row("bmc_techinstn")
         lblProcedure.InnerText = row("pdc_desc")
-        HidBmcSlno.Value = Request.QueryString("BmcSlno")
-        HidBmcCnt.Value = Request.QueryString("bmcCnt")
         HidPD_CODE.Value = row("pd_code")
         hidOrderNo.Value = row("bmc_orderno")
         hidSex.Value = row("pt_sex")
@@ -169,6 +180,138 @@ Partial Public Class Radiology_ResultEntryForm
         hidScanNo.Value = Request.QueryString("ScanNo")
         HidBillDate.Value = billDate
         hidIpno.Value = row("bm_ipno")
+        ' J12: the other radiology order lines of the bill.
+        cmbLinkProcedure.Items.Add(New ListItem("", ""))
+        For Each line As DataRow In Query("SELECT l.bmc_cnt::text, p.pdc_desc FROM bill_line l JOIN procedure p ON p.pd_code = l.pd_code" &
+                                          " WHERE l.bmc_slno = @p0 AND l.bmc_cnt <> @p1 AND p.pd_type = 'R' ORDER BY l.bmc_cnt",
+                                          CLng(HidBmcSlno.Value), CInt(HidBmcCnt.Value)).Rows
+            cmbLinkProcedure.Items.Add(New ListItem(line("pdc_desc"), line("bmc_cnt")))
+        Next
+    End Sub
+
+    Protected Sub cmbLinkProcedure_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbLinkProcedure.SelectedIndexChanged
+        hdnLinkBmcSlno.Value = If(cmbLinkProcedure.SelectedValue = "", "", HidBmcSlno.Value)
+        hdnLinkBmcCnt.Value = cmbLinkProcedure.SelectedValue
+    End Sub
+
+    ' J10: shows the order line's saved result, if it has one, with its rows and attachments, and
+    ' binds the four lists.
+    Private Sub LoadResult()
+        ViewState("Contrast") = NewList("Contrast", "pdc_desc", "rcc_contrastpdcode", "RCC_REACTION", "Saved", "Removed")
+        ViewState("Filim") = NewList("Filim", "FLC_DESC", "FL_CODE", "FLN_USED", "FLN_WASTED", "Saved", "Removed")
+        ViewState("Medication") = NewList("Medication", "ItemName", "ItemCode", "ItemRemarks", "ITChecked", "RMN_SLNO", "Saved", "Removed")
+        ViewState("Attachments") = NewList("Attachments", "File", "VirtualPath", "Saved", "Removed")
+        Dim result As DataTable = Query(
+            "SELECT r.*, COALESCE(t.rt_name, '') AS rt_name, COALESCE(rd.do_name, '') AS radiologist, COALESCE(m.mc_name, '') AS machine," &
+            " COALESCE(a.an_desc, '') AS antype, COALESCE(ad.do_name, '') AS anaesthesiologist" &
+            " FROM radiology_result r LEFT JOIN report_template t ON t.rt_id = r.rt_id LEFT JOIN doctor rd ON rd.do_code = r.rr_radiologist" &
+            " LEFT JOIN machine m ON m.mc_code = r.rr_machine LEFT JOIN anaesthesia_type a ON a.an_code = r.rr_antype" &
+            " LEFT JOIN doctor ad ON ad.do_code = r.rr_anaesthesiologist" &
+            " WHERE r.bmc_slno = @p0 AND r.bmc_cnt = @p1", CLng(HidBmcSlno.Value), CInt(HidBmcCnt.Value))
+        If result.Rows.Count > 0 Then
+            Dim row As DataRow = result.Rows(0)
+            Dim id As Integer = row("rr_id")
+            ViewState("ResultId") = id
+            DivReportDate.InnerText = CDate(row("rr_date")).ToString("dd/MM/yyyy")
+            txtReportNameEdit.Value = row("rt_name")
+            hdnReportId.Value = row("rt_id")
+            ckFormContent.Text = row("rr_text")
+            txtImpression.Text = row("rr_impression")
+            txtRadiolgist.Value = row("radiologist")
+            hidRadiologist.Value = row("rr_radiologist")
+            txtMachineName.Value = row("machine")
+            hidMachineCode.Value = row("rr_machine")
+            chkProvResult.Checked = row("rr_provisional") = "Y"
+            chkOnCall.Checked = row("rr_oncall") = "Y"
+            txtCount.Value = row("rr_count")
+            txtRemarks.Value = row("rr_remarks")
+            chkAnaesReq.Checked = row("rr_anaesthesia") = "Y"
+            txtAneasTypes.Value = row("antype")
+            hidAnTypeCode.Value = row("rr_antype")
+            txtAnesthesiologist.Value = row("anaesthesiologist")
+            hdnAnesthesiologist.Value = row("rr_anaesthesiologist")
+            txtAnaesRemarks.Value = row("rr_anaesremarks")
+            hdnAssignedDocode.Value = row("rr_assigned")
+            chkVerified.Checked = row("rr_verified") = "Y"
+            chkPreliminary.Checked = row("rr_preliminary") = "Y"
+            CType(ViewState("Contrast"), DataTable).Merge(Query(
+                "SELECT p.pdc_desc, c.rcc_contrastpdcode, c.rcc_reaction AS ""RCC_REACTION"", 'Y' AS ""Saved"", 'N' AS ""Removed""" &
+                " FROM result_contrast c JOIN procedure p ON p.pd_code = c.rcc_contrastpdcode WHERE c.rr_id = @p0", id))
+            CType(ViewState("Filim"), DataTable).Merge(Query(
+                "SELECT f.flc_desc AS ""FLC_DESC"", r.fl_code AS ""FL_CODE"", r.fln_used AS ""FLN_USED"", r.fln_wasted AS ""FLN_WASTED""," &
+                " 'Y' AS ""Saved"", 'N' AS ""Removed"" FROM result_film r JOIN film f ON f.fl_code = r.fl_code WHERE r.rr_id = @p0", id))
+            CType(ViewState("Medication"), DataTable).Merge(Query(
+                "SELECT m.item_name AS ""ItemName"", r.item_code AS ""ItemCode"", r.item_remarks AS ""ItemRemarks"", r.it_checked AS ""ITChecked""," &
+                " r.rmn_slno::text AS ""RMN_SLNO"", 'Y' AS ""Saved"", 'N' AS ""Removed"" FROM result_medication r" &
+                " JOIN medicine m ON m.item_code = r.item_code WHERE r.rr_id = @p0 ORDER BY r.rmn_slno", id))
+            CType(ViewState("Attachments"), DataTable).Merge(Query(
+                "SELECT ra_file AS ""File"", ra_path AS ""VirtualPath"", 'Y' AS ""Saved"", 'N' AS ""Removed"" FROM result_attachment WHERE rr_id = @p0", id))
+        End If
+        BindList(rptContrastDetails, "Contrast")
+        BindList(rptFilimDetails, "Filim")
+        BindList(RptMedication, "Medication")
+        BindList(rptAttachmants, "Attachments")
+    End Sub
+
+    ' J9: refuses a result without its template, radiologist, machine or report text; else stores
+    ' it, with its rows and attachments, for the order line and for the linked one (J12), and shows
+    ' it again as saved.
+    Protected Sub btnSave_ServerClick(sender As Object, e As EventArgs) Handles btnSave.ServerClick
+        Dim missing As String = If(hdnReportId.Value = "", "Choose the report name from the list.",
+                                If(hidRadiologist.Value = "", "Choose the radiologist from the list.",
+                                If(hidMachineCode.Value = "", "Choose the machine from the list.",
+                                If(ckFormContent.Text.Trim() = "", "Enter the report.", Nothing))))
+        If missing IsNot Nothing Then
+            Alert(missing)
+            Return
+        End If
+        Using conn As NpgsqlConnection = OpenConnection(), transaction As NpgsqlTransaction = conn.BeginTransaction()
+            Dim id As Integer = SaveResult(conn, HidBmcSlno.Value, HidBmcCnt.Value)
+            If hdnLinkBmcCnt.Value <> "" Then SaveResult(conn, hdnLinkBmcSlno.Value, hdnLinkBmcCnt.Value)
+            SaveList(conn, "Contrast", id, "DELETE FROM result_contrast WHERE rr_id = @p0 AND rcc_contrastpdcode = @p1", "rcc_contrastpdcode",
+                     "INSERT INTO result_contrast VALUES (@p0, @p1, @p2)", "rcc_contrastpdcode", "RCC_REACTION")
+            SaveList(conn, "Filim", id, "DELETE FROM result_film WHERE rr_id = @p0 AND fl_code = @p1", "FL_CODE",
+                     "INSERT INTO result_film VALUES (@p0, @p1, @p2, @p3)", "FL_CODE", "FLN_USED", "FLN_WASTED")
+            SaveList(conn, "Medication", id, "DELETE FROM result_medication WHERE rr_id = @p0 AND rmn_slno = CAST(@p1 AS int)", "RMN_SLNO",
+                     "INSERT INTO result_medication (rr_id, item_code, item_remarks, it_checked) VALUES (@p0, @p1, @p2, @p3)", "ItemCode", "ItemRemarks", "ITChecked")
+            SaveList(conn, "Attachments", id, "", "", "INSERT INTO result_attachment VALUES (@p0, @p1, @p2)", "File", "VirtualPath")
+            transaction.Commit()
+        End Using
+        LoadResult()
+    End Sub
+
+    Private Shared ReadOnly ResultColumns As String() = {
+        "bmc_slno", "bmc_cnt", "rt_id", "rr_text", "rr_impression", "rr_radiologist", "rr_machine", "rr_provisional", "rr_oncall",
+        "rr_count", "rr_remarks", "rr_anaesthesia", "rr_antype", "rr_anaesthesiologist", "rr_anaesremarks", "rr_assigned",
+        "rr_verified", "rr_preliminary", "rr_usercode"}
+
+    ' Inserts or updates the result of one order line and returns its id.
+    Private Function SaveResult(conn As NpgsqlConnection, bmcSlno As Long, bmcCnt As Integer) As Integer
+        Dim anaesthesia As Boolean = chkAnaesReq.Checked
+        Dim values As Object() = {
+            bmcSlno, bmcCnt, CInt(hdnReportId.Value), ckFormContent.Text, txtImpression.Text, hidRadiologist.Value, hidMachineCode.Value,
+            YesNo(chkProvResult.Checked), YesNo(chkOnCall.Checked), txtCount.Value, txtRemarks.Value, YesNo(anaesthesia),
+            If(anaesthesia, hidAnTypeCode.Value, ""), If(anaesthesia, hdnAnesthesiologist.Value, ""), If(anaesthesia, txtAnaesRemarks.Value, ""),
+            hdnAssignedDocode.Value, YesNo(chkVerified.Checked), YesNo(chkPreliminary.Checked), Session("usercode") & ""}
+        Return Execute(conn,
+            "INSERT INTO radiology_result (" & String.Join(", ", ResultColumns) & ", rr_date) VALUES (" &
+            String.Join(", ", ResultColumns.Select(Function(c, i) "@p" & i)) & ", now()) ON CONFLICT (bmc_slno, bmc_cnt) DO UPDATE SET " &
+            String.Join(", ", ResultColumns.Skip(2).Select(Function(c) c & " = EXCLUDED." & c)) & ", rr_date = now() RETURNING rr_id", values)
+    End Function
+
+    Private Shared Function YesNo(value As Boolean) As String
+        Return If(value, "Y", "N")
+    End Function
+
+    ' Deletes the list's saved rows that were removed, then inserts its new rows.
+    Private Sub SaveList(conn As NpgsqlConnection, key As String, id As Integer, deleteSql As String, keyColumn As String, insertSql As String, ParamArray columns() As String)
+        Dim table As DataTable = ViewState(key)
+        For Each row As DataRow In table.Select("Saved = 'Y' AND Removed = 'Y'")
+            Execute(conn, deleteSql, id, row(keyColumn))
+        Next
+        For Each row As DataRow In table.Select("Saved <> 'Y' AND Removed <> 'Y'")
+            Execute(conn, insertSql, {CObj(id)}.Concat(columns.Select(Function(c) row(c))).ToArray())
+        Next
     End Sub
 
     ' The lists behind the lookup boxes, by the Type the page script sends: the code and name of each
@@ -210,22 +353,9 @@ Partial Public Class Radiology_ResultEntryForm
         Return table
     End Function
 
-    Private Sub BindLists()
-        ViewState("Contrast") = NewList("Contrast", "pdc_desc", "rcc_contrastpdcode", "RCC_REACTION", "Saved", "Removed")
-        ViewState("Filim") = NewList("Filim", "FLC_DESC", "FL_CODE", "FLN_USED", "FLN_WASTED", "Saved", "Removed")
-        ViewState("Medication") = NewList("Medication", "ItemName", "ItemCode", "ItemRemarks", "ITChecked", "RMN_SLNO", "Saved", "Removed")
-        ViewState("Attachments") = NewList("Attachments", "File", "VirtualPath", "Saved")
-        BindList(rptContrastDetails, "Contrast")
-        BindList(rptFilimDetails, "Filim")
-        BindList(RptMedication, "Medication")
-        BindList(rptAttachmants, "Attachments")
-    End Sub
-
     ' The rows shown: those not removed. A command's row number counts these rows only.
     Private Shared Function ShownRows(table As DataTable) As DataView
-        Dim view As New DataView(table)
-        If table.Columns.Contains("Removed") Then view.RowFilter = "Removed <> 'Y'"
-        Return view
+        Return New DataView(table, "Removed <> 'Y'", "", DataViewRowState.CurrentRows)
     End Function
 
     Private Sub BindList(repeater As Repeater, key As String)
@@ -344,5 +474,10 @@ Partial Public Class Radiology_ResultEntryForm
         txtAneasTypes.Disabled = Not chkAnaesReq.Checked
         txtAnesthesiologist.Disabled = Not chkAnaesReq.Checked
         txtAnaesRemarks.Disabled = Not chkAnaesReq.Checked
+        ' J9, J11: once the result is saved, Preview is enabled and the verification boxes show.
+        Dim saved As Boolean = ViewState("ResultId") IsNot Nothing
+        btnPrint.Disabled = Not saved
+        DivVerification.Visible = saved
+        DivPreliminary.Visible = saved
     End Sub
 End Class
