@@ -1,20 +1,6 @@
 ' J8: image files attached to the result.
 Public Class AttachmentTests
-    Implements IDisposable
-
-    Private Const Png As String = "iVBORw0KGgoAAAANSUhEUgAAAAEAAAABCAYAAAAfFcSJAAAADUlEQVR42mNk+M9QDwADhgGAWjR9awAAAABJRU5ErkJggg=="
-    Private ReadOnly Browser As IWebDriver = NewBrowser()
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Browser.Quit()
-    End Sub
-
-    Private Sub Attach(bill As Long, name As String, content As Byte())
-        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), bill & "-" & name)
-        IO.File.WriteAllBytes(path, content)
-        Browser.FindElement(By.Id("btnAttach")).Click()
-        Browser.FindElement(By.Id("FupFname")).SendKeys(path)
-    End Sub
+    Inherits BrowserTest
 
     <Fact>
     Public Sub UploadedImagesAreListedWithTheirThumbnails()
@@ -22,9 +8,9 @@ Public Class AttachmentTests
         OpenForm(Browser, bill)
         Script(Browser, "CKEDITOR.instances.ckFormContent.setData('<p>Typed before the upload</p>')")
         Browser.FindElement(By.Id("txtRemarks")).SendKeys("kept too")
-        Attach(bill, "scan-a.png", Convert.FromBase64String(Png))
+        Attach(Browser, bill & "-scan-a.png", Convert.FromBase64String(Png))
         WaitUntil(Browser, "return document.querySelectorAll('#tblAttachments td.AttachName').length === 1")
-        Attach(bill, "scan-b.png", Convert.FromBase64String(Png))
+        Attach(Browser, bill & "-scan-b.png", Convert.FromBase64String(Png))
         WaitUntil(Browser, "return document.querySelectorAll('#tblAttachments td.AttachName').length === 2")
         WaitForEditors(Browser)
 
@@ -40,7 +26,7 @@ Public Class AttachmentTests
     Public Sub AFileOfAnotherTypeIsRefused()
         Dim bill As Long = NewOrder()
         OpenForm(Browser, bill)
-        Attach(bill, "notes.txt", System.Text.Encoding.ASCII.GetBytes("not an image"))
+        Attach(Browser, bill & "-notes.txt", System.Text.Encoding.ASCII.GetBytes("not an image"))
         Assert.Equal("Only jpg,jpeg,png,gif,bmp files can be attached.", Text(Browser, "spfile"))
         Assert.Empty(Browser.FindElements(By.CssSelector("#tblAttachments td.AttachName")))
     End Sub

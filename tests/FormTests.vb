@@ -1,13 +1,7 @@
 ' J1 and J15: the form opens for an order line, refuses markup in the query, and its tabs and
 ' editors work.
 Public Class FormTests
-    Implements IDisposable
-
-    Private ReadOnly Browser As IWebDriver = NewBrowser()
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Browser.Quit()
-    End Sub
+    Inherits BrowserTest
 
     <Fact>
     Public Sub OpeningAnOrderLineFillsTheHeaderExamBoxAndKeys()

@@ -1,12 +1,6 @@
 ' J4 to J7: the contrast, film and medication lists of the Other Details tab, and anaesthesia.
 Public Class ListTests
-    Implements IDisposable
-
-    Private ReadOnly Browser As IWebDriver = NewBrowser()
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Browser.Quit()
-    End Sub
+    Inherits BrowserTest
 
     Private Function OpenOtherDetails() As Long
         Dim bill As Long = NewOrder()

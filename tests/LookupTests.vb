@@ -2,13 +2,7 @@ Imports OpenQA.Selenium.Support.UI
 
 ' J2, J3 and J13: the lookup boxes, the report template load and the assigned radiologist.
 Public Class LookupTests
-    Implements IDisposable
-
-    Private ReadOnly Browser As IWebDriver = NewBrowser()
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Browser.Quit()
-    End Sub
+    Inherits BrowserTest
 
     <Fact>
     Public Sub ChoosingATemplateOfTheProcedureLoadsItsTextIntoTheReport()

@@ -1,12 +1,6 @@
 ' J9 to J12 and J14: saving the result, opening it again, verifying, linking and previewing it.
 Public Class SaveTests
-    Implements IDisposable
-
-    Private ReadOnly Browser As IWebDriver = NewBrowser()
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Browser.Quit()
-    End Sub
+    Inherits BrowserTest
 
     ' Chooses a template (its text fills the report), a radiologist and a machine, all named
     ' after the bill so that the lookups find only these.
@@ -42,10 +36,7 @@ Public Class SaveTests
         Scalar("INSERT INTO anaesthesia_type VALUES (@p0, @p1)", "AN" & bill, "General " & bill)
         Scalar("INSERT INTO doctor VALUES (@p0, @p1, 'A')", "ANS" & bill, "Dr. Anaes " & bill)
         OpenForm(Browser, bill)
-        IO.File.WriteAllBytes(IO.Path.Combine(IO.Path.GetTempPath(), bill & ".png"),
-            Convert.FromBase64String("iVBORw0KGgoAAAANSUhEUgAAAAEAAAABCAYAAAAfFcSJAAAADUlEQVR42mNk+M9QDwADhgGAWjR9awAAAABJRU5ErkJggg=="))
-        Browser.FindElement(By.Id("btnAttach")).Click()
-        Browser.FindElement(By.Id("FupFname")).SendKeys(IO.Path.Combine(IO.Path.GetTempPath(), bill & ".png"))
+        Attach(Browser, bill & ".png", Convert.FromBase64String(Png))
         WaitUntil(Browser, "return document.querySelectorAll('#tblAttachments td.AttachName').length === 1")
         WaitForEditors(Browser)
         FillMandatory(bill)

@@ -100,6 +100,17 @@ Public Module Site
         AfterPostback(driver, Sub() driver.FindElement(By.XPath(path & "//input[@title='" & title & "']")).Click())
     End Sub
 
+    ' A PNG image of one pixel.
+    Public Const Png As String = "iVBORw0KGgoAAAANSUhEUgAAAAEAAAABCAYAAAAfFcSJAAAADUlEQVR42mNk+M9QDwADhgGAWjR9awAAAABJRU5ErkJggg=="
+
+    ' "Attach Files", then a file of this name and content chosen in the upload row.
+    Public Sub Attach(driver As IWebDriver, fileName As String, content As Byte())
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), fileName)
+        IO.File.WriteAllBytes(path, content)
+        driver.FindElement(By.Id("btnAttach")).Click()
+        driver.FindElement(By.Id("FupFname")).SendKeys(path)
+    End Sub
+
     ' Waits for the page's alert, accepts it and returns its text.
     Public Function AcceptAlert(driver As IWebDriver) As String
         Dim wait As New WebDriverWait(driver, TimeSpan.FromSeconds(10))
@@ -118,3 +129,14 @@ Public Module Site
         Return driver.FindElement(By.Id(id)).GetAttribute("value")
     End Function
 End Module
+
+' A test class with its own headless Chromium, closed when its tests are done.
+Public MustInherit Class BrowserTest
+    Implements IDisposable
+
+    Protected ReadOnly Browser As IWebDriver = NewBrowser()
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Browser.Quit()
+    End Sub
+End Class
