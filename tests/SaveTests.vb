@@ -2,12 +2,17 @@
 Public Class SaveTests
     Inherits BrowserTest
 
-    ' Chooses a template (its text fills the report), a radiologist and a machine, all named
-    ' after the bill so that the lookups find only these.
-    Private Sub FillMandatory(bill As Long)
+    ' A template (its text is "Normal study."), a radiologist and a machine, all named after the
+    ' bill so that the lookups find only these.
+    Private Sub AddMandatoryLists(bill As Long)
         Scalar("INSERT INTO report_template (pd_code, rt_name, rt_text) VALUES (@p0, @p1, '<p>Normal study.</p>')", "PD" & bill, "Plain " & bill)
         Scalar("INSERT INTO doctor VALUES (@p0, @p1, 'R')", "RAD" & bill, "Dr. Rad " & bill)
         Scalar("INSERT INTO machine VALUES (@p0, @p1)", "MC" & bill, "Scanner " & bill)
+    End Sub
+
+    ' Chooses the template (its text fills the report), the radiologist and the machine.
+    Private Sub FillMandatory(bill As Long)
+        AddMandatoryLists(bill)
         Choose(Browser, "txtReportNameEdit", "Plain " & bill, "Plain " & bill)
         WaitUntil(Browser, "var e = CKEDITOR.instances.ckFormContent; return e && e.status === 'ready' && e.getData().indexOf('Normal study.') >= 0")
         Choose(Browser, "txtRadiolgist", "Rad " & bill, "Dr. Rad " & bill)
@@ -103,9 +108,7 @@ Public Class SaveTests
                                     WaitForEditors(Browser)
                                 End Sub
         trySave()
-        Scalar("INSERT INTO report_template (pd_code, rt_name, rt_text) VALUES (@p0, @p1, '<p>Text</p>')", "PD" & bill, "Plain " & bill)
-        Scalar("INSERT INTO doctor VALUES (@p0, @p1, 'R')", "RAD" & bill, "Dr. Rad " & bill)
-        Scalar("INSERT INTO machine VALUES (@p0, @p1)", "MC" & bill, "Scanner " & bill)
+        AddMandatoryLists(bill)
         Choose(Browser, "txtReportNameEdit", "Plain " & bill, "Plain " & bill)
         WaitUntil(Browser, "var e = CKEDITOR.instances.ckFormContent; return e && e.status === 'ready' && e.getData() !== ''")
         trySave()
