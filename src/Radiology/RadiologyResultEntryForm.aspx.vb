@@ -439,12 +439,14 @@ Partial Public Class Radiology_ResultEntryForm
             Return
         End If
         Dim folder As String = "~/Uploads/" & CLng(HidBmcSlno.Value) & "_" & CInt(HidBmcCnt.Value) & "/"
+        ' Stored under a name of its own, so that a later file of the same name leaves it be.
+        Dim stored As String = folder & Guid.NewGuid().ToString("N") & IO.Path.GetExtension(name)
         IO.Directory.CreateDirectory(Server.MapPath(folder))
-        FupFname.SaveAs(Server.MapPath(folder & name))
+        FupFname.SaveAs(Server.MapPath(stored))
         Dim table As DataTable = ViewState("Attachments")
         Dim row As DataRow = table.NewRow()
         row("File") = name
-        row("VirtualPath") = ResolveUrl(folder & name)
+        row("VirtualPath") = ResolveUrl(stored)
         row("Saved") = "N"
         table.Rows.Add(row)
         spfile.InnerText = ""
