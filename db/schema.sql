@@ -103,14 +103,16 @@ CREATE TABLE IF NOT EXISTS radiology_result (
 CREATE TABLE IF NOT EXISTS result_contrast (
     rr_id              int NOT NULL,
     rcc_contrastpdcode varchar(20) NOT NULL,
-    rcc_reaction       char(1) NOT NULL
+    rcc_reaction       char(1) NOT NULL,
+    rcc_slno           serial PRIMARY KEY
 );
 
 CREATE TABLE IF NOT EXISTS result_film (
     rr_id      int NOT NULL,
     fl_code    varchar(20) NOT NULL,
     fln_used   varchar(10) NOT NULL DEFAULT '',
-    fln_wasted varchar(10) NOT NULL DEFAULT ''
+    fln_wasted varchar(10) NOT NULL DEFAULT '',
+    fln_slno   serial PRIMARY KEY
 );
 
 CREATE TABLE IF NOT EXISTS result_medication (

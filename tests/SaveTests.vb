@@ -127,20 +127,30 @@ Public Class SaveTests
     Public Sub ADeletedSavedRowIsDeletedByTheNextSave()
         Dim bill As Long = NewOrder()
         Scalar("INSERT INTO procedure VALUES (@p0, @p1, 'C')", "CA" & bill, "Iohexol " & bill)
+        Scalar("INSERT INTO film VALUES (@p0, @p1)", "FA" & bill, "14x17 film " & bill)
         OpenForm(Browser, bill)
         FillMandatory(bill)
         Browser.FindElement(By.LinkText("Other Details")).Click()
         Choose(Browser, "txtContrastAgent", "Iohexol " & bill, "Iohexol " & bill)
         RowButton(Browser, "tblContrast", "Add Item")
+        ' The same film twice: deleting one of them keeps the other.
+        For Each used As String In {"2", "3"}
+            Choose(Browser, "txtFilim", "14x17 film " & bill, "14x17 film " & bill)
+            Box(Browser, "txtnoFilmUsed").SendKeys(used)
+            RowButton(Browser, "tblFilim", "Add Item")
+        Next
         Save()
         Const Stored As String = "SELECT count(*) FROM result_contrast c JOIN radiology_result r USING (rr_id) WHERE r.bmc_slno = @p0"
         Assert.Equal(1L, Scalar(Stored, bill))
         RowButton(Browser, "tblContrast", "Delete Item", 1)
+        RowButton(Browser, "tblFilim", "Delete Item", 1)
         Assert.Empty(Rows(Browser, "tblContrast"))
         Assert.Equal(1L, Scalar(Stored, bill))
         Save()
         Assert.Equal(0L, Scalar(Stored, bill))
         Assert.Empty(Rows(Browser, "tblContrast"))
+        Assert.Equal("3", Scalar("SELECT string_agg(f.fln_used, ',') FROM result_film f JOIN radiology_result r USING (rr_id) WHERE r.bmc_slno = @p0", bill))
+        Assert.Equal({"14x17 film " & bill & "|3|||"}, Rows(Browser, "tblFilim"))
     End Sub
 
     <Fact>

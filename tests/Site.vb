@@ -73,7 +73,7 @@ Public Module Site
     Public Function Choose(driver As IWebDriver, name As String, typed As String, entry As String) As Integer
         Box(driver, name).SendKeys(typed)
         Dim wait As New WebDriverWait(driver, TimeSpan.FromSeconds(10))
-        Dim found As IWebElement = wait.Until(Function(d) d.FindElements(By.XPath("//div[@id='lookupList']/div[.='" & entry & "']")).FirstOrDefault())
+        Dim found As IWebElement = wait.Until(Function(d) d.FindElements(By.XPath("//div[@id='lookupList']/div[.='" & entry & "']")).FirstOrDefault(Function(e) e.Displayed))
         Dim count As Integer = driver.FindElements(By.CssSelector("#lookupList div")).Count
         found.Click()
         Return count

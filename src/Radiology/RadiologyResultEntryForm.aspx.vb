@@ -197,8 +197,8 @@ Partial Public Class Radiology_ResultEntryForm
     ' J10: shows the order line's saved result, if it has one, with its rows and attachments, and
     ' binds the four lists.
     Private Sub LoadResult()
-        ViewState("Contrast") = NewList("Contrast", "pdc_desc", "rcc_contrastpdcode", "RCC_REACTION", "Saved", "Removed")
-        ViewState("Filim") = NewList("Filim", "FLC_DESC", "FL_CODE", "FLN_USED", "FLN_WASTED", "Saved", "Removed")
+        ViewState("Contrast") = NewList("Contrast", "pdc_desc", "rcc_contrastpdcode", "RCC_REACTION", "RCC_SLNO", "Saved", "Removed")
+        ViewState("Filim") = NewList("Filim", "FLC_DESC", "FL_CODE", "FLN_USED", "FLN_WASTED", "FLN_SLNO", "Saved", "Removed")
         ViewState("Medication") = NewList("Medication", "ItemName", "ItemCode", "ItemRemarks", "ITChecked", "RMN_SLNO", "Saved", "Removed")
         ViewState("Attachments") = NewList("Attachments", "File", "VirtualPath", "Saved", "Removed")
         Dim result As DataTable = Query(
@@ -235,11 +235,11 @@ Partial Public Class Radiology_ResultEntryForm
             chkVerified.Checked = row("rr_verified") = "Y"
             chkPreliminary.Checked = row("rr_preliminary") = "Y"
             CType(ViewState("Contrast"), DataTable).Merge(Query(
-                "SELECT p.pdc_desc, c.rcc_contrastpdcode, c.rcc_reaction AS ""RCC_REACTION"", 'Y' AS ""Saved"", 'N' AS ""Removed""" &
-                " FROM result_contrast c JOIN procedure p ON p.pd_code = c.rcc_contrastpdcode WHERE c.rr_id = @p0", id))
+                "SELECT p.pdc_desc, c.rcc_contrastpdcode, c.rcc_reaction AS ""RCC_REACTION"", c.rcc_slno::text AS ""RCC_SLNO"", 'Y' AS ""Saved"", 'N' AS ""Removed""" &
+                " FROM result_contrast c JOIN procedure p ON p.pd_code = c.rcc_contrastpdcode WHERE c.rr_id = @p0 ORDER BY c.rcc_slno", id))
             CType(ViewState("Filim"), DataTable).Merge(Query(
                 "SELECT f.flc_desc AS ""FLC_DESC"", r.fl_code AS ""FL_CODE"", r.fln_used AS ""FLN_USED"", r.fln_wasted AS ""FLN_WASTED""," &
-                " 'Y' AS ""Saved"", 'N' AS ""Removed"" FROM result_film r JOIN film f ON f.fl_code = r.fl_code WHERE r.rr_id = @p0", id))
+                " r.fln_slno::text AS ""FLN_SLNO"", 'Y' AS ""Saved"", 'N' AS ""Removed"" FROM result_film r JOIN film f ON f.fl_code = r.fl_code WHERE r.rr_id = @p0 ORDER BY r.fln_slno", id))
             CType(ViewState("Medication"), DataTable).Merge(Query(
                 "SELECT m.item_name AS ""ItemName"", r.item_code AS ""ItemCode"", r.item_remarks AS ""ItemRemarks"", r.it_checked AS ""ITChecked""," &
                 " r.rmn_slno::text AS ""RMN_SLNO"", 'Y' AS ""Saved"", 'N' AS ""Removed"" FROM result_medication r" &
@@ -268,9 +268,9 @@ Partial Public Class Radiology_ResultEntryForm
         Using conn As NpgsqlConnection = OpenConnection(), transaction As NpgsqlTransaction = conn.BeginTransaction()
             Dim id As Integer = SaveResult(conn, HidBmcSlno.Value, HidBmcCnt.Value)
             If hdnLinkBmcCnt.Value <> "" Then SaveResult(conn, hdnLinkBmcSlno.Value, hdnLinkBmcCnt.Value)
-            SaveList(conn, "Contrast", id, "DELETE FROM result_contrast WHERE rr_id = @p0 AND rcc_contrastpdcode = @p1", "rcc_contrastpdcode",
+            SaveList(conn, "Contrast", id, "DELETE FROM result_contrast WHERE rr_id = @p0 AND rcc_slno = CAST(@p1 AS int)", "RCC_SLNO",
                      "INSERT INTO result_contrast VALUES (@p0, @p1, @p2)", "rcc_contrastpdcode", "RCC_REACTION")
-            SaveList(conn, "Filim", id, "DELETE FROM result_film WHERE rr_id = @p0 AND fl_code = @p1", "FL_CODE",
+            SaveList(conn, "Filim", id, "DELETE FROM result_film WHERE rr_id = @p0 AND fln_slno = CAST(@p1 AS int)", "FLN_SLNO",
                      "INSERT INTO result_film VALUES (@p0, @p1, @p2, @p3)", "FL_CODE", "FLN_USED", "FLN_WASTED")
             SaveList(conn, "Medication", id, "DELETE FROM result_medication WHERE rr_id = @p0 AND rmn_slno = CAST(@p1 AS int)", "RMN_SLNO",
                      "INSERT INTO result_medication (rr_id, item_code, item_remarks, it_checked) VALUES (@p0, @p1, @p2, @p3)", "ItemCode", "ItemRemarks", "ITChecked")
