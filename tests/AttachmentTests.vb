@@ -8,10 +8,11 @@ Public Class AttachmentTests
         OpenForm(Browser, bill)
         Script(Browser, "CKEDITOR.instances.ckFormContent.setData('<p>Typed before the upload</p>')")
         Browser.FindElement(By.Id("txtRemarks")).SendKeys("kept too")
-        Attach(Browser, bill & " scan #1.png", Convert.FromBase64String(Png))
+        Dim image As Byte() = Convert.FromBase64String(Png)
+        Attach(Browser, bill & " scan #1.png", image)
         WaitUntil(Browser, "return document.querySelectorAll('#tblAttachments td.AttachName').length === 1")
         ' A second file of the same name, a camera-sized one, keeps the first file as it was.
-        Attach(Browser, bill & " scan #1.png", Convert.FromBase64String(Png).Concat(New Byte(5000000) {}).ToArray())
+        Attach(Browser, bill & " scan #1.png", image.Concat(New Byte(5000000) {}).ToArray())
         WaitUntil(Browser, "return document.querySelectorAll('#tblAttachments td.AttachName').length === 2")
         WaitForEditors(Browser)
 
@@ -19,7 +20,7 @@ Public Class AttachmentTests
         Assert.Equal({"1|" & bill & " scan #1.png", "2|" & bill & " scan #1.png"},
                      rows.Select(Function(r) r.FindElement(By.XPath("td[1]")).Text & "|" & r.FindElement(By.XPath("td[3]")).Text))
         WaitUntil(Browser, "return [].every.call(document.querySelectorAll('img.RadAttachImage'), function (i) { return i.complete && i.naturalWidth === 1; })")
-        Assert.Equal({Convert.FromBase64String(Png).Length, Convert.FromBase64String(Png).Length + 5000001},
+        Assert.Equal({image.Length, image.Length + 5000001},
                      CType(Script(Browser, "return [].map.call(document.querySelectorAll('img.RadAttachImage'), function (i) {" &
                                            " var x = new XMLHttpRequest(); x.open('GET', i.src, false);" &
                                            " x.overrideMimeType('text/plain; charset=x-user-defined'); x.send(); return x.responseText.length; })"),
