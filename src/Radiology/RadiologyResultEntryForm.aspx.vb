@@ -3,7 +3,7 @@
 ' string (BmcSlno, bmcCnt, PdCode); the data lives in PostgreSQL (db/schema.sql).
 Partial Public Class Radiology_ResultEntryForm
     Inherits Page
-    Implements SessionState.IRequiresSessionState
+    Implements SessionState.IReadOnlySessionState
 
     Protected WithEvents ScriptManager1 As ScriptManager
     Protected WithEvents DivPtNo As HtmlGenericControl
