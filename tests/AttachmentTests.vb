@@ -1,4 +1,4 @@
-' J8: image files attached to the result.
+' Image files attached to the result.
 Public Class AttachmentTests
     Inherits BrowserTest
 

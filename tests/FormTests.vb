@@ -1,4 +1,4 @@
-' J1 and J15: the form opens for an order line, refuses markup in the query, and its tabs and
+' The form opens for an order line, refuses markup in the query, and its tabs and
 ' editors work.
 Public Class FormTests
     Inherits BrowserTest

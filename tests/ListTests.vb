@@ -1,4 +1,4 @@
-' J4 to J7: the contrast, film and medication lists of the Other Details tab, and anaesthesia.
+' The contrast, film and medication lists of the Other Details tab, and anaesthesia.
 Public Class ListTests
     Inherits BrowserTest
 

@@ -1,6 +1,6 @@
 Imports OpenQA.Selenium.Support.UI
 
-' J2, J3 and J13: the lookup boxes, the report template load and the assigned radiologist.
+' The lookup boxes, the report template load and the assigned radiologist.
 Public Class LookupTests
     Inherits BrowserTest
 

@@ -1,4 +1,4 @@
-' J9 to J12 and J14: saving the result, opening it again, verifying, linking and previewing it.
+' Saving the result, opening it again, verifying, linking and previewing it.
 Public Class SaveTests
     Inherits BrowserTest
 

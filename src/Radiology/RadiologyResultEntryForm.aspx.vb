@@ -180,7 +180,7 @@ Partial Public Class Radiology_ResultEntryForm
         hidScanNo.Value = Request.QueryString("ScanNo")
         HidBillDate.Value = billDate
         hidIpno.Value = row("bm_ipno")
-        ' J12: the other radiology order lines of the bill.
+        ' The other radiology order lines of the bill.
         cmbLinkProcedure.Items.Add(New ListItem("", ""))
         For Each line As DataRow In Query("SELECT l.bmc_cnt::text, p.pdc_desc FROM bill_line l JOIN procedure p ON p.pd_code = l.pd_code" &
                                           " WHERE l.bmc_slno = @p0 AND l.bmc_cnt <> @p1 AND p.pd_type = 'R' ORDER BY l.bmc_cnt",
@@ -194,7 +194,7 @@ Partial Public Class Radiology_ResultEntryForm
         hdnLinkBmcCnt.Value = cmbLinkProcedure.SelectedValue
     End Sub
 
-    ' J10: shows the order line's saved result, if it has one, with its rows and attachments, and
+    ' Shows the order line's saved result, if it has one, with its rows and attachments, and
     ' binds the four lists.
     Private Sub LoadResult()
         ViewState("Contrast") = NewList("Contrast", "pdc_desc", "rcc_contrastpdcode", "RCC_REACTION", "RCC_SLNO", "Saved", "Removed")
@@ -253,8 +253,8 @@ Partial Public Class Radiology_ResultEntryForm
         BindList(rptAttachmants, "Attachments")
     End Sub
 
-    ' J9: refuses a result without its template, radiologist, machine or report text; else stores
-    ' it, with its rows and attachments, for the order line and for the linked one (J12), and shows
+    ' Refuses a result without its template, radiologist, machine or report text; else stores
+    ' it, with its rows and attachments, for the order line and for the linked one, and shows
     ' it again as saved.
     Protected Sub btnSave_ServerClick(sender As Object, e As EventArgs) Handles btnSave.ServerClick
         Dim missing As String = If(hdnReportId.Value = "", "Choose the report name from the list.",
@@ -337,7 +337,7 @@ Partial Public Class Radiology_ResultEntryForm
         Return items
     End Function
 
-    ' J2: the chosen template's text goes into the report editor.
+    ' The chosen template's text goes into the report editor.
     Protected Sub btnLoad_ServerClick(sender As Object, e As EventArgs) Handles btnLoad.ServerClick
         Dim template As DataTable = Query("SELECT rt_text FROM report_template WHERE rt_id = @p0", CInt(hdnReportId.Value))
         If template.Rows.Count > 0 Then ckFormContent.Text = template.Rows(0)("rt_text")
@@ -363,7 +363,7 @@ Partial Public Class Radiology_ResultEntryForm
         repeater.DataBind()
     End Sub
 
-    ' J4 to J6: each list's entry row fields (the item's name, its code, then the rest) and the
+    ' Each list's entry row fields (the item's name, its code, then the rest) and the
     ' columns they fill.
     Protected Sub rptContrastDetails_ItemCommand(source As Object, e As RepeaterCommandEventArgs) Handles rptContrastDetails.ItemCommand
         ListCommand(rptContrastDetails, "Contrast", e, {"txtContrastAgent", "hidContrastAgent", "CmbReaction"},
@@ -430,7 +430,7 @@ Partial Public Class Radiology_ResultEntryForm
         End If
     End Sub
 
-    ' J8: the chosen file is stored in a folder of the order line under ~/Uploads and listed; a
+    ' The chosen file is stored in a folder of the order line under ~/Uploads and listed; a
     ' type not in sAllowedTypes is refused.
     Protected Sub btnUpload_Click(sender As Object, e As EventArgs) Handles btnUpload.Click
         Dim name As String = IO.Path.GetFileName(FupFname.FileName)
@@ -470,13 +470,13 @@ Partial Public Class Radiology_ResultEntryForm
         ScriptManager.RegisterStartupScript(Upd1, GetType(Page), "alert", "alert(" & HttpUtility.JavaScriptStringEncode(message, True) & ");", True)
     End Sub
 
-    ' J7: the anaesthesia fields are open while anaesthesia is required; the page class builds them
+    ' The anaesthesia fields are open while anaesthesia is required; the page class builds them
     ' disabled on every request.
     Protected Sub Page_PreRender(sender As Object, e As EventArgs) Handles Me.PreRender
         txtAneasTypes.Disabled = Not chkAnaesReq.Checked
         txtAnesthesiologist.Disabled = Not chkAnaesReq.Checked
         txtAnaesRemarks.Disabled = Not chkAnaesReq.Checked
-        ' J9, J11: once the result is saved, Preview is enabled and the verification boxes show.
+        ' Once the result is saved, Preview is enabled and the verification boxes show.
         Dim saved As Boolean = ViewState("ResultId") IsNot Nothing
         btnPrint.Disabled = Not saved
         DivVerification.Visible = saved
