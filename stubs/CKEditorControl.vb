@@ -29,7 +29,7 @@ Namespace CKEditor.NET
             Dim script As String = String.Format(
                 "if (CKEDITOR.instances['{0}']) CKEDITOR.instances['{0}'].destroy(true);" &
                 "CKEDITOR.replace('{0}', {{ extraPlugins: '{1}', height: '{2}', htmlEncodeOutput: true }});",
-                ClientID, ExtraPlugins, Height.ToString())
+                ClientID, ExtraPlugins, Height)
             ScriptManager.RegisterStartupScript(Me, GetType(CKEditorControl), ClientID, script, True)
             ' An editor writes its text back into the textarea on a form submit only; an asynchronous
             ' postback is not one, so the editors are told to before any postback reads the form.
